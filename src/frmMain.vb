@@ -65,7 +65,7 @@ Public Class frmMain
     End Sub
     ''' <summary>
     ''' Starts the tool on a background thread and returns "S" at once, before the tool has run.
-    ''' Completion shows only as strFinish in the activity log.
+    ''' Completion, or the error that kept the tool from starting, shows only in the activity log.
     ''' </summary>
     Public Function RunProcess(ByVal strApp As String, ByVal strArguments As String, ByVal strFinish As String) As String
         Dim t As New Threading.Thread(New ThreadStart(Sub()
@@ -75,14 +75,26 @@ Public Class frmMain
                                                           proc.StartInfo.RedirectStandardOutput = True
                                                           proc.StartInfo.UseShellExecute = False
                                                           proc.StartInfo.CreateNoWindow = True
-                                                          proc.Start()
-                                                          proc.WaitForExit()
+                                                          Try
+                                                              proc.Start()
+                                                              ' Reading the output to its end keeps the tool
+                                                              ' from blocking on a full pipe.
+                                                              proc.StandardOutput.ReadToEnd()
+                                                              proc.WaitForExit()
+                                                          Catch ex As Exception
+                                                              strFinish = "Error: Could not start " + strApp + ". " + ex.Message
+                                                          End Try
+                                                          proc.Dispose()
                                                           ' appendStatus touches txtActivity, so it must run
                                                           ' on the UI thread. Invoke moves it there after the
                                                           ' tool exits.
-                                                          Me.Invoke(New MethodInvoker(Sub()
-                                                                                          appendStatus(strFinish)
-                                                                                      End Sub))
+                                                          Try
+                                                              Me.Invoke(New MethodInvoker(Sub()
+                                                                                              appendStatus(strFinish)
+                                                                                          End Sub))
+                                                          Catch ex As InvalidOperationException
+                                                              ' The form was closed while the tool ran.
+                                                          End Try
                                                       End Sub))
         t.Start()
         Return "S"

@@ -64,6 +64,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ToolThatCannotStartIsReportedInLog()
+        ' Under stubs/ there are no Windows tools.
+        form.rbWindows.Checked = True
+        Click(form.btnUncompress, Input("sat.z", Frame(Satellite())), Path.Combine(folder, "sat"))
+        WaitFor("Could not start")
+        Assert.Contains("Error: Could not start win_gis/nbspunz.exe.", form.txtActivity.Text)
+        Assert.False(File.Exists(Path.Combine(folder, "sat")))
+    End Sub
+
+    <Fact>
     Public Sub CancellingOpenDialogRunsNothing()
         For Each button As Button In {form.btnUncompress, form.btnASCII, form.btnShapefile}
             Dim log As String = form.txtActivity.Text
@@ -75,13 +85,18 @@ Public Class JobTests
     ''' <summary>Clicks button, opens infile and saves as outfile in folder, then waits for the tool.</summary>
     Private Sub Run(ByVal button As Button, ByVal infile As String, ByVal outfile As String)
         Click(button, infile, Path.Combine(folder, outfile))
+        WaitFor("Finished")
+        Assert.Contains(outfile & vbNewLine, form.txtActivity.Text)
+        form.txtActivity.Text = ""
+    End Sub
+
+    ''' <summary>Lets the tool run until the log holds text, for a minute at most.</summary>
+    Private Sub WaitFor(ByVal text As String)
         Dim until As DateTime = Now.AddSeconds(60)
-        While Not form.txtActivity.Text.Contains("Finished") AndAlso Now < until
+        While Not form.txtActivity.Text.Contains(text) AndAlso Now < until
             Application.DoEvents()
             Thread.Sleep(20)
         End While
-        Assert.Contains(outfile & vbNewLine, form.txtActivity.Text)
-        form.txtActivity.Text = ""
     End Sub
 
     ''' <summary>
