@@ -60,7 +60,7 @@ Public Class frmMain
             ' Only radar input passes -C to the uncompress tool.
             z_option = "-C "
         End If
-        Dim result As String = RunProcess(unz_gis, z_option + " -o """ + outfile + """ """ + infile + """", "Finished Uncompressing " + outfile)
+        RunProcess(unz_gis, z_option + " -o """ + outfile + """ """ + infile + """", "Finished Uncompressing " + outfile)
         Return
     End Sub
     ''' <summary>
@@ -125,13 +125,11 @@ Public Class frmMain
 
         ' Each path is wrapped in quotes so names with spaces stay one argument.
         Dim commandLine As String = "-a """ + outfile + """ """ + infile + """"
-        Dim result As String = ""
         If rbSat.Checked Then
-            result = RunProcess(sat_gis, commandLine, "Finished converting " + infile + " to " + outfile)
+            RunProcess(sat_gis, commandLine, "Finished converting " + infile + " to " + outfile)
         ElseIf rbRad.Checked Then
-            result = RunProcess(rad_gis, commandLine, "Finished converting " + infile + " to " + outfile)
+            RunProcess(rad_gis, commandLine, "Finished converting " + infile + " to " + outfile)
         End If
-        result = ""
     End Sub
 
     Private Sub btnShapefile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShapefile.Click
@@ -148,13 +146,11 @@ Public Class frmMain
         Dim outfile As String = SaveFileDialog1.FileName
 
         Dim commandLine As String = "-p """ + outfile + """ """ + infile + """"
-        Dim result As String = ""
         If rbSat.Checked Then
-            result = RunProcess(sat_gis, commandLine, "Finished converting " + infile + " to " + outfile)
+            RunProcess(sat_gis, commandLine, "Finished converting " + infile + " to " + outfile)
         ElseIf rbRad.Checked Then
-            result = RunProcess(rad_gis, commandLine, "Finished converting " + infile + " to " + outfile)
+            RunProcess(rad_gis, commandLine, "Finished converting " + infile + " to " + outfile)
         End If
-        result = ""
     End Sub
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim pf As String = "win"
